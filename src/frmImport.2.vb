@@ -226,11 +226,6 @@ Partial Public Class frmImport
         Next
     End Sub
 
-    Private Function SqlText(ByVal Value As Object) As String
-        ' VB concatenation turns DBNull and Nothing into "", so null source values are stored as
-        ' empty strings, not NULL. Single quotes are doubled to stay inside the SQL literal.
-        Return CStr("" & Value).Replace("'", "''")
-    End Function
 #Region "import"
     Private Sub CopyRow(ByVal RowSource As System.Data.DataRow, ByVal RowDestination As System.Data.DataRow, ByVal FieldsSource() As String, ByVal FieldsDestination() As String)
         Dim DestinationField As String

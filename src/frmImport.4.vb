@@ -211,7 +211,7 @@ Partial Public Class frmImport
 
     Private Sub ImportNieobecnosciKorekta()
         StatusTable = "Nieobecnosci - korekta"
-        Dim cp As New CzasPracy
+        Dim cp As New CzasPracy(CurrentCN)
         Dim AddQuery = "SELECT * FROM nieobecnosci"
         Dim TabelaObecnosci As DataTable
         ' This reads absences from the new database, not the Access file, so it only has rows

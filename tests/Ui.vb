@@ -1,0 +1,48 @@
+''' <summary>
+''' Drives the import dialog as a user does: Import.Execute opens it, the step runs once it
+''' shows, and every message box is read and closed with its first button.
+''' </summary>
+Public Class Ui
+    Public Shared ReadOnly Messages As New List(Of String)
+
+    Public Shared Function Run(ByVal UserStep As Action(Of Form)) As Boolean
+        Messages.Clear()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", "true")
+        ' Two timers: Mono does not raise a timer's Tick again while its handler runs, and the
+        ' step's handler waits inside the dialog's message boxes.
+        Dim Boxes As New Timer With {.Interval = 50}
+        AddHandler Boxes.Tick,
+            Sub()
+                For Each Box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.GetType().Name = "MessageBoxForm").ToList()
+                    Messages.Add(CStr(Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box)))
+                    Box.Close()
+                Next
+            End Sub
+        Dim Starter As New Timer With {.Interval = 50}
+        AddHandler Starter.Tick,
+            Sub()
+                Dim Dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(F) TypeOf F Is frmImport AndAlso F.Visible)
+                If Dialog Is Nothing Then Return
+                Starter.Stop()
+                UserStep(Dialog)
+            End Sub
+        Boxes.Start()
+        Starter.Start()
+        Try
+            Return New Import().Execute("Firma", "Kadry", "KadryCommon", "Common")
+        Finally
+            Boxes.Dispose()
+            Starter.Dispose()
+        End Try
+    End Function
+
+    Public Shared Function Find(Of T As Control)(ByVal Dialog As Form, ByVal Name As String) As T
+        Return CType(Dialog.Controls.Find(Name, True)(0), T)
+    End Function
+
+    ''' <summary>Selects a tab and clicks Wykonaj.</summary>
+    Public Shared Sub Wykonaj(ByVal Dialog As Form, ByVal Tab As Integer)
+        Find(Of TabControl)(Dialog, "TabControl1").SelectedIndex = Tab
+        Find(Of Button)(Dialog, "btnOK").PerformClick()
+    End Sub
+End Class
