@@ -305,7 +305,7 @@ Partial Public Class frmImport
         Dim s, FieldString, InsertString As String
 
         s = "SELECT NR_RACH_BANK AS numer FROM PLATN_RACHBANK"
-        InsertString = "INSERT INTO FIRMAKONTA (nr_konta) VALUES (@numer) "
+        InsertString = "INSERT INTO FIRMAKONTA (nr_konta) VALUES (@numer ) "
         FieldString = "numer"
         FIelds = FieldString.Split(",")
         ImportTableSQL(s, InsertString, FIelds, "")

@@ -26,14 +26,26 @@ Public Class Ui
                 Starter.Stop()
                 UserStep(Dialog)
             End Sub
+        ' An exception that escapes the dialog closes it and fails the test.
+        Dim Failure As Exception = Nothing
+        Dim OnFailure As Threading.ThreadExceptionEventHandler =
+            Sub(Sender, E)
+                Failure = E.Exception
+                For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                    Open.Close()
+                Next
+            End Sub
+        AddHandler Application.ThreadException, OnFailure
         Boxes.Start()
         Starter.Start()
         Try
-            Return New Import().Execute("Firma", "Kadry", "KadryCommon", "Common")
+            Run = New Import().Execute("Firma", "Kadry", "KadryCommon", "Biznesmen")
         Finally
+            RemoveHandler Application.ThreadException, OnFailure
             Boxes.Dispose()
             Starter.Dispose()
         End Try
+        If Failure IsNot Nothing Then Throw New InvalidOperationException("The dialog failed", Failure)
     End Function
 
     Public Shared Function Find(Of T As Control)(ByVal Dialog As Form, ByVal Name As String) As T
