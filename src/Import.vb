@@ -343,7 +343,7 @@ Partial Public Class frmImport
                 ' Keeps the folder including the last backslash, e.g. "C:\dane\prac.dbf" gives
                 ' "C:\dane\", because the dBase provider takes a directory as its data source. On
                 ' cancel FileName is "" and this yields "".
-                lblDOSplik.Text = .FileName.Substring(0, .FileName.LastIndexOf("\") + 1)
+                lblDOSplik.Text = .FileName.Substring(0, .FileName.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
             Catch
             End Try
         End With

@@ -246,6 +246,7 @@ Partial Public Class frmImport
         For i = 0 To ErrorID.Count - 1
             blad = ErrorID(i)
             Query3 = "UPDATE PlacePracownicySkladniki SET skl_id=1" & blad & " WHERE skl_id =" & blad
+            ADONET.ExecuteQuery(CnKadry, Query3)
         Next
         ' Składnik liczba dni chorobowych jest w jednym a I chorobowe a II chorobowe (okresowy) w drugim 
         Query3 = "UPDATE PlacePracownicySkladniki SET typ=1 WHERE skl_id=118"
@@ -338,6 +339,7 @@ Partial Public Class frmImport
         For i = 0 To ErrorID.Count - 1
             blad = ErrorID(i)
             Query3 = "UPDATE PL_OBLICZONE SET skl_id=1" & blad & " WHERE skl_id =" & blad
+            ADONET.ExecuteQuery(CnKadry, Query3)
         Next
 
         ' Składnik liczba dni chorobowych jest w jednym a II chorobowe (okresowy) w drugim 
