@@ -1,21 +1,21 @@
 Public Class PlatnikTests
-    ''' <summary>The Płatnik tables that tabs 2 and 3 read, with two insured persons and a payer.</summary>
+    ''' <summary>The Płatnik tables that tabs 2 and 3 read, with two insured persons and a payer; {0} and {1} are dates.</summary>
     Public Const Source As String = "
-CREATE TABLE UBEZP_IDENT (ID_UBEZPIECZONY int, NAZWISKO nvarchar(50), IMIEPIERW nvarchar(50), DATAURODZ datetime, PESEL nvarchar(11), NIP nvarchar(10), RODZDOK int, SERIANRDOK nvarchar(20))
-INSERT INTO UBEZP_IDENT VALUES (7, 'Kowalska', 'Anna', '1980-05-06T00:00:00', '80050612345', '1111111111', 1, 'ABC123456')
-INSERT INTO UBEZP_IDENT VALUES (9, 'Nowak', 'Jan', '1975-01-02T00:00:00', '75010254321', '2222222222', 1, 'DEF654321')
-CREATE TABLE UBEZP_adres (ID_UBEZPIECZONY int, TYP_ADRESU nvarchar(1), KODPOCZTOWY nvarchar(6), MIEJSCOWOSC nvarchar(50), GMINA nvarchar(50), ULICA nvarchar(50), NUMERDOMU nvarchar(10), NUMERLOKALU nvarchar(10), TELEFON nvarchar(20), FAKS nvarchar(20))
-INSERT INTO UBEZP_adres VALUES (7, 'Z', '00-001', 'Warszawa', 'Śródmieście', 'Długa', '1', '2', '111', '112')
-INSERT INTO UBEZP_adres VALUES (9, 'Z', '30-001', 'Kraków', 'Kraków', 'Krótka', '3', '', '333', '')
-INSERT INTO UBEZP_adres VALUES (1, 'S', '60-001', 'Poznań', 'Poznań', 'Firmowa', '10', '', '600', '601')
-INSERT INTO UBEZP_adres VALUES (1, 'K', '60-002', 'Poznań', 'Poznań', 'Pocztowa', '20', '5', '602', '')
-CREATE TABLE PLATNIK (ID int, NAZWASKR nvarchar(50))
-INSERT INTO PLATNIK VALUES (1, 'PŁATNIK')
-CREATE TABLE PLATN_IDENT (ID_PLATNIK int, NIP nvarchar(10), REGON nvarchar(14), NAZWAFIRMA nvarchar(100))
-INSERT INTO PLATN_IDENT VALUES (1, '7777777777', '123456789', 'Płatnik Spółka z o.o.')
-CREATE TABLE PLATN_RACHBANK (NR_RACH_BANK nvarchar(34))
-INSERT INTO PLATN_RACHBANK VALUES ('11222233334444555566667777')
-INSERT INTO PLATN_RACHBANK VALUES ('99888877776666555544443333')"
+CREATE TABLE UBEZP_IDENT (ID_UBEZPIECZONY int, NAZWISKO nvarchar(50), IMIEPIERW nvarchar(50), DATAURODZ datetime, PESEL nvarchar(11), NIP nvarchar(10), RODZDOK int, SERIANRDOK nvarchar(20));
+INSERT INTO UBEZP_IDENT VALUES (7, 'Kowalska', 'Anna', {0}, '80050612345', '1111111111', 1, 'ABC123456');
+INSERT INTO UBEZP_IDENT VALUES (9, 'Nowak', 'Jan', {1}, '75010254321', '2222222222', 1, 'DEF654321');
+CREATE TABLE UBEZP_adres (ID_UBEZPIECZONY int, TYP_ADRESU nvarchar(1), KODPOCZTOWY nvarchar(6), MIEJSCOWOSC nvarchar(50), GMINA nvarchar(50), ULICA nvarchar(50), NUMERDOMU nvarchar(10), NUMERLOKALU nvarchar(10), TELEFON nvarchar(20), FAKS nvarchar(20));
+INSERT INTO UBEZP_adres VALUES (7, 'Z', '00-001', 'Warszawa', 'Śródmieście', 'Długa', '1', '2', '111', '112');
+INSERT INTO UBEZP_adres VALUES (9, 'Z', '30-001', 'Kraków', 'Kraków', 'Krótka', '3', '', '333', '');
+INSERT INTO UBEZP_adres VALUES (1, 'S', '60-001', 'Poznań', 'Poznań', 'Firmowa', '10', '', '600', '601');
+INSERT INTO UBEZP_adres VALUES (1, 'K', '60-002', 'Poznań', 'Poznań', 'Pocztowa', '20', '5', '602', '');
+CREATE TABLE PLATNIK (ID int, NAZWASKR nvarchar(50));
+INSERT INTO PLATNIK VALUES (1, 'PŁATNIK');
+CREATE TABLE PLATN_IDENT (ID_PLATNIK int, NIP nvarchar(10), REGON nvarchar(14), NAZWAFIRMA nvarchar(100));
+INSERT INTO PLATN_IDENT VALUES (1, '7777777777', '123456789', 'Płatnik Spółka z o.o.');
+CREATE TABLE PLATN_RACHBANK (NR_RACH_BANK nvarchar(34));
+INSERT INTO PLATN_RACHBANK VALUES ('11222233334444555566667777');
+INSERT INTO PLATN_RACHBANK VALUES ('99888877776666555544443333');"
 
     ''' <summary>What tabs 2 and 3 leave in the host's databases.</summary>
     Public Shared Sub AssertImported(ByVal H As Host)
@@ -41,8 +41,22 @@ INSERT INTO PLATN_RACHBANK VALUES ('99888877776666555544443333')"
     Public Sub SqlServerTabImportsPersonsAndPayer()
         Using H As New Host
             H.Run("master", "CREATE DATABASE Platnik")
-            H.Run("Platnik", Source)
+            H.Run("Platnik", String.Format(Source, "'1980-05-06T00:00:00'", "'1975-01-02T00:00:00'"))
             Assert.True(Ui.Run(Sub(Dialog) FillServerTab(Dialog, H.Address, "Platnik")))
+            AssertImported(H)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessTabWithPasswordImportsTheSame()
+        Using H As New Host
+            Dim File As String = Sources.Access(String.Format(Source, Sources.D("1980-05-06"), Sources.D("1975-01-02")))
+            Assert.True(Ui.Run(
+                Sub(Dialog)
+                    Ui.Choose(Dialog, 3, "btnAccess", File)
+                    Ui.Find(Of TextBox)(Dialog, "txtPlatnikAccessPswd").Text = "tajne"
+                    Ui.Find(Of Button)(Dialog, "btnOK").PerformClick()
+                End Sub))
             AssertImported(H)
         End Using
     End Sub

@@ -4,6 +4,8 @@
 ''' </summary>
 Public Class Ui
     Public Shared ReadOnly Messages As New List(Of String)
+    ''' <summary>The files to choose, in order, in the file dialogs that open.</summary>
+    Public Shared ReadOnly Files As New Queue(Of String)
 
     Public Shared Function Run(ByVal UserStep As Action(Of Form)) As Boolean
         Messages.Clear()
@@ -17,6 +19,10 @@ Public Class Ui
                     Messages.Add(CStr(Box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Box)))
                     Box.Close()
                 Next
+                For Each Chooser As Form In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.GetType().Name = "DialogForm").ToList()
+                    Chooser.Controls.OfType(Of ComboBox)().Last(Function(C) C.GetType() Is GetType(ComboBox)).Text = Files.Dequeue()
+                    Chooser.Controls.OfType(Of Button)().First(Function(B) B.Text = "Open").PerformClick()
+                Next
             End Sub
         Dim Starter As New Timer With {.Interval = 50}
         AddHandler Starter.Tick,
@@ -25,6 +31,8 @@ Public Class Ui
                 If Dialog Is Nothing Then Return
                 Starter.Stop()
                 UserStep(Dialog)
+                ' A step that leaves the dialog open ends it as a user closes the window.
+                If Dialog.Visible Then Dialog.Close()
             End Sub
         ' An exception that escapes the dialog closes it and fails the test.
         Dim Failure As Exception = Nothing
@@ -51,6 +59,13 @@ Public Class Ui
     Public Shared Function Find(Of T As Control)(ByVal Dialog As Form, ByVal Name As String) As T
         Return CType(Dialog.Controls.Find(Name, True)(0), T)
     End Function
+
+    ''' <summary>Selects a tab and chooses File with the button that opens the file dialog.</summary>
+    Public Shared Sub Choose(ByVal Dialog As Form, ByVal Tab As Integer, ByVal Button As String, ByVal File As String)
+        Find(Of TabControl)(Dialog, "TabControl1").SelectedIndex = Tab
+        Files.Enqueue(File)
+        Find(Of Button)(Dialog, Button).PerformClick()
+    End Sub
 
     ''' <summary>Selects a tab and clicks Wykonaj.</summary>
     Public Shared Sub Wykonaj(ByVal Dialog As Form, ByVal Tab As Integer)
