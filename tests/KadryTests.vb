@@ -84,7 +84,7 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);"
     End Sub
 
     <Fact>
-    Public Sub ImportsEmployeesPayAbsencesCompanyBanksAndOffices()
+    Public Sub ImportsEmployeesPayLeaveAndCompany()
         Using H As New Host
             Import(H, False)
             ' Pracodawca_typ 4 makes Prac_typ 2; department 1 makes Prac_typ 3, Pracodawca_typ 4.
@@ -97,17 +97,18 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);"
             Assert.Equal({"0|KJU - Usługi Kowalski Jan|KJU|15"}, H.Rows("Firma", "SELECT archiwum, NAZWA, NAZWA_SKROCONA, nkp FROM firma"))
             Assert.Equal({"1|Główna", "4|Boczna"}, H.Rows("Firma", "SELECT typ, ULICA FROM adresy ORDER BY typ"))
             Assert.Equal({"1|12 3456"}, H.Rows("Firma", "SELECT status, nr_konta FROM FIRMAKONTA"))
-            Assert.Equal({"1|Bank A|Bankowa"}, H.Rows("Biznesmen", "SELECT b.id, b.NAZWA, a.ULICA FROM banki b JOIN adresy a ON a.id = b.Id_adres"))
-            Assert.Equal({"1|US Poznań|Skarbowa"}, H.Rows("Biznesmen", "SELECT u.id, u.NAZWA, a.ULICA FROM urzedyskarbowe u JOIN adresy a ON a.id = u.Id_adres"))
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ZachowacRelacjeKeepsBankAndOfficeIds()
+    ''' <summary>Each bank and tax office is linked to its own new address; "Zachować relacje" keeps their ids.</summary>
+    <Theory>
+    <InlineData(False, 1, 1)>
+    <InlineData(True, 3, 7)>
+    Public Sub BanksAndOfficesGetTheirAddresses(ByVal KeepIds As Boolean, ByVal BankId As Integer, ByVal OfficeId As Integer)
         Using H As New Host
-            Import(H, True)
-            Assert.Equal({"3|Bank A|Bankowa"}, H.Rows("Biznesmen", "SELECT b.id, b.NAZWA, a.ULICA FROM banki b JOIN adresy a ON a.id = b.Id_adres"))
-            Assert.Equal({"7|US Poznań|Skarbowa"}, H.Rows("Biznesmen", "SELECT u.id, u.NAZWA, a.ULICA FROM urzedyskarbowe u JOIN adresy a ON a.id = u.Id_adres"))
+            Import(H, KeepIds)
+            Assert.Equal({BankId & "|Bank A|Bankowa"}, H.Rows("Biznesmen", "SELECT b.id, b.NAZWA, a.ULICA FROM banki b JOIN adresy a ON a.id = b.Id_adres"))
+            Assert.Equal({OfficeId & "|US Poznań|Skarbowa"}, H.Rows("Biznesmen", "SELECT u.id, u.NAZWA, a.ULICA FROM urzedyskarbowe u JOIN adresy a ON a.id = u.Id_adres"))
         End Using
     End Sub
 
