@@ -135,7 +135,6 @@ Partial Class frmImport
         Me.Label4.Text = "Uwaga: opcje standardowo nie zaznaczone są niezalecane."
         Me.Label4.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         'btnFile
-        Me.btnFile.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnFile.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnFile.Location = New System.Drawing.Point(517, 36)
         Me.btnFile.Name = "btnFile"
@@ -244,7 +243,6 @@ Partial Class frmImport
         Me.Label5.Text = "Baza:"
         Me.Label5.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         'btnDOS
-        Me.btnDOS.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnDOS.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnDOS.Location = New System.Drawing.Point(529, 40)
         Me.btnDOS.Name = "btnDOS"
@@ -429,7 +427,6 @@ Partial Class frmImport
         Me.Label13.Text = "Baza:"
         Me.Label13.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         'btnAccess
-        Me.btnAccess.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnAccess.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.btnAccess.Location = New System.Drawing.Point(533, 40)
         Me.btnAccess.Name = "btnAccess"

@@ -64,7 +64,10 @@ Public Class Ui
     Public Shared Sub Choose(ByVal Dialog As Form, ByVal Tab As Integer, ByVal Button As String, ByVal File As String)
         Find(Of TabControl)(Dialog, "TabControl1").SelectedIndex = Tab
         Files.Enqueue(File)
-        Find(Of Button)(Dialog, Button).PerformClick()
+        ' A user reaches only a button that lies inside its tab page.
+        Dim Chooser As Button = Find(Of Button)(Dialog, Button)
+        Assert.True(Chooser.Parent.ClientRectangle.Contains(Chooser.Bounds), Button & " lies outside its tab page")
+        Chooser.PerformClick()
     End Sub
 
     ''' <summary>Selects a tab and clicks Wykonaj.</summary>
