@@ -141,10 +141,8 @@ Partial Public Class frmImport
         QInsert = "SELECT * FROM pracownicyrodzina"
 
         FieldsAccess = "prac_id,NAZWISKO,IMIE1,PESEL,NIP,DATAURODZ,DokRodz,DokNumer,POKREWIENSTWO,UPRAWNIONA_UBEZP,UPR_Datauzysk,UPR_DataUtraty,WspolGosp,Niepelnosprawnosc_KOD,InnyAdres,KOD,MIASTO,GMINADZIELNICA,ULICA,NRDOMU,NRMIESZKANIA,TELEFON1,TELEFON2,WylUtrzymanie"
-        ' The trailing comma leaves an empty last entry in both lists, so they remain the same
-        ' length.
-        FieldsA = (FieldsAccess & ",").Split(","c)
-        FieldsF = (FieldsAccess & ",").Split(","c)
+        FieldsA = FieldsAccess.Split(","c)
+        FieldsF = FieldsAccess.Split(","c)
         Fields3 = New String() {}
         ImportTable(QAcces, QInsert, FieldsA, FieldsF, Fields3, Fields3)
 
@@ -234,8 +232,8 @@ Partial Public Class frmImport
         SelectQuery &= "FROM PL_DEFPL_PRAC INNER JOIN pl_skl ON PL_DEFPL_PRAC.skl_id=pl_skl.id "
         QInsert2 = "SELECT * FROM PlacePracownicySkladniki"
         Fields3 = "prac_id,wyplata_nr,skl_id"
-        Fields4 = (Fields3 & ",").Split(","c)
-        Fields5 = (Fields3 & ",").Split(","c)
+        Fields4 = Fields3.Split(","c)
+        Fields5 = Fields3.Split(","c)
         ' Paired by position with Fields6, which lists typ and wartosc.
         QOleSelect = "0,0".Split(","c)
         Fields6 = "typ,wartosc".Split(","c)

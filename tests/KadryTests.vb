@@ -3,7 +3,7 @@ Imports Lanlerix.Kadry.ImportDanych.Tests.Sources
 ''' <summary>Tab 0: the older HR program's Access file.</summary>
 Public Class KadryTests
     ''' <summary>Every table that the tab 0 import reads, with two employees and a little of each kind of data.</summary>
-    Private Shared Function Source() As String
+    Private Shared Function Source(ByVal Extra As String) As String
         Return $"
 CREATE TABLE twersja (wersja INTEGER); INSERT INTO twersja VALUES (58);
 CREATE TABLE firma (archiwum INTEGER, RODZAJ INTEGER, NAZWA TEXT, NAZWA1 TEXT, REPREZENTANT, NIP, REGON, EKD, US_ID, DATAROZPDZIAL DATE, PodlegaRejestr, REJESTR_NAZWA, REJESTR_ORGAN, REJESTR_DATA DATE,
@@ -30,7 +30,8 @@ CREATE TABLE prac_ZUS (prac_id INTEGER, ZUS_IDENTYFIKATOR, ZGLOS_SPOL DATE, ZGLO
  UbezpSpolDobr_EMER, UbezpSpolDobr_RENT, UbezpSpolDobr_CHOR, WYREJ_UBSPOL DATE, WYREJ_UBZDROW DATE, WYREJ_EMER DATE, WYREJ_RENT DATE, WYREJ_CHOR DATE, WYREJ_WYPAD DATE, WYREJ_ZDROW DATE, KOD_UBEZPIECZENIA, KasaCH_KOD, UbezpSpol_FP, UbezpSpol_FGSP);
 INSERT INTO prac_ZUS (prac_id, KOD_UBEZPIECZENIA) VALUES (1, '011000'); INSERT INTO prac_ZUS (prac_id, KOD_UBEZPIECZENIA) VALUES (2, '011000');
 CREATE TABLE prac_hiszatr (prac_id, ZAKLADNAZWA, ZAKLADADRES, STANOWISKO, WARUNKIZWOL, staz_tafirma, staz_lat, staz_mies, Staz_dni, okres_od DATE, okres_do DATE);
-CREATE TABLE prac_rodz (prac_id, NAZWISKO);
+CREATE TABLE prac_rodz (prac_id, NAZWISKO, IMIE1, PESEL, NIP, DATAURODZ DATE, DokRodz, DokNumer, POKREWIENSTWO, UPRAWNIONA_UBEZP, UPR_Datauzysk DATE, UPR_DataUtraty DATE, WspolGosp, Niepelnosprawnosc_KOD,
+ InnyAdres, KOD, MIASTO, GMINADZIELNICA, ULICA, NRDOMU, NRMIESZKANIA, TELEFON1, TELEFON2, WylUtrzymanie); INSERT INTO prac_rodz (prac_id, NAZWISKO) VALUES (1, 'Kowalska');
 CREATE TABLE wypadki (id, DATA DATE, OPIS); CREATE TABLE f_wyp (id, nazwa); CREATE TABLE prac_wyp (prac_id, WYP_ID, ILOSC);
 CREATE TABLE PL_OKRESY (id INTEGER, NAZWA, ZUS_MIESIAC, ZUS_ROK, US_MIESIAC, US_ROK, WYP_DZIEN, WYP_MIESIAC, WYP_ROK, WYPLATA_NR, PODSTAWOWY YESNO, ZAMKNIETY YESNO, TYP INTEGER, MIESIAC INTEGER, ROK INTEGER);
 INSERT INTO PL_OKRESY (id, NAZWA, PODSTAWOWY, ZAMKNIETY, TYP, MIESIAC, ROK) VALUES (1, 'Marzec', -1, 0, 0, 3, 2024);
@@ -66,13 +67,13 @@ CREATE TABLE umowyzlecenia (id INTEGER, prac_id INTEGER, TEMAT TEXT, ZUS, UbezpS
  data4 DATE, data5 DATE, wzorzec TEXT, NUMER TEXT, OKRES_ID, bruttovat, stawkavat, vat, zus_skl1 INTEGER, zus_skl2, zus_skl3, zus_skl4, zus_skl5, zus_skl6, kwota0 DOUBLE, kwota1, kwota2, kwota3, kwota4, kwota5, kwota6,
  zus_skladki, zus_zdrowotne1, zus_zdrowotne2, zus_zdrowotne, rodzaj);
 INSERT INTO umowyzlecenia (id, prac_id, TEMAT, wzorzec, NUMER, zus_skl1, kwota0) VALUES (1, 2, 'Remont', 'UZ2', '1/2024', 976, 1000);
-CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);"
+CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);" & Extra
     End Function
 
-    Private Shared Sub Import(ByVal H As Host, ByVal KeepIds As Boolean)
+    Private Shared Sub Import(ByVal H As Host, ByVal KeepIds As Boolean, Optional ByVal Extra As String = "", Optional ByVal Ending As String = "Import zakończony sukcesem")
         ' A component with id 180 is the host's own already.
         H.Run("Kadry", "INSERT INTO placeskladniki (id, NAZWA) VALUES (180, 'Składnik hosta')")
-        Dim File As String = Access(Source())
+        Dim File As String = Access(Source(Extra))
         Assert.True(Ui.Run(
             Sub(Dialog)
                 Ui.Choose(Dialog, 0, "btnFile", File)
@@ -80,7 +81,7 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);"
                 Ui.Find(Of CheckBox)(Dialog, "chkBankiID").Checked = KeepIds
                 Ui.Find(Of Button)(Dialog, "btnOK").PerformClick()
             End Sub))
-        Assert.StartsWith("Import zakończony", Ui.Messages.Last())
+        Assert.Equal(Ending, Ui.Messages.Last())
     End Sub
 
     <Fact>
@@ -128,6 +129,14 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);"
             Assert.Equal({"180|Składnik hosta", "1180|Premia"}, H.Rows("Kadry", "SELECT id, NAZWA FROM placeskladniki ORDER BY id"))
             Assert.Equal({"1180"}, H.Rows("Kadry", "SELECT skl_id FROM PlacePracownicySkladniki"))
             Assert.Equal({"1180|500"}, H.Rows("Kadry", "SELECT SKL_ID, SKL_wartosc FROM PL_OBLICZONE WHERE SKL_wartosc = 500"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AWrongDateIsLoggedOnceAndTheImportEndsWithErrors()
+        Using H As New Host
+            Import(H, False, $"INSERT INTO prac_hiszatr (prac_id, ZAKLADNAZWA, okres_do) VALUES (1, 'Huta', {D("1899-12-30")});", "Import zakończony z błędami.Sprawdź plik 'ImportError.txt'")
+            Assert.Single(Text.RegularExpressions.Regex.Matches(File.ReadAllText("ImportError.txt"), "Wrong date"))
         End Using
     End Sub
 
