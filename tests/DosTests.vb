@@ -10,6 +10,11 @@ Public Class DosTests
                         {"Żółkiewska", "Małgorzata", "K", "19800506", "", "", "", "Łódź", "ABC1", "80050612345", "", "90-001", "Łódź", "Łódź", "Łódź", "Wólczańska", "1", "2", "łódzkie", "Łódź", "20200101", "księgowa", "1/2", "1061011", "0110", "15", "pracownik"})
             Sources.Dbf(Folder & "PWSPOL.DBF", {"NAZWISKO", "IMIE_1", "DATA_URODZ:D", "IMIE_2", "IMIE_OJCA", "IMIE_MATKI", "MIEJSCE_UR", "PESEL", "NIP", "KOD_PT", "MIEJSCOWOS", "GMINA", "POWIAT", "ULICA", "N_DM", "N_LK", "WOJEWODZ", "POCZTA"},
                         {"Śliwa", "Józef", "19600101", "", "", "", "", "60010112345", "", "", "Łódź", "", "", "", "", "", "", ""})
+            ' A file whose header names no code page is read as 852.
+            Using Partners As FileStream = File.OpenWrite(Folder & "PWSPOL.DBF")
+                Partners.Position = 29
+                Partners.WriteByte(0)
+            End Using
             Dim Chosen As String = Nothing
             Assert.True(Ui.Run(
                 Sub(Dialog)

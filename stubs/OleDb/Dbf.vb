@@ -25,8 +25,8 @@ Namespace Global.System.Data.OleDb
             Dim Data() As Byte = IO.File.ReadAllBytes(File)
             Dim Records As Integer = BitConverter.ToInt32(Data, 4)
             Dim HeaderLength As Integer = BitConverter.ToUInt16(Data, 8), RecordLength As Integer = BitConverter.ToUInt16(Data, 10)
-            Dim CodePage As Integer = 852
-            CodePages.TryGetValue(Data(29), CodePage)
+            Dim CodePage As Integer
+            If Not CodePages.TryGetValue(Data(29), CodePage) Then CodePage = 852
             Dim Text As Encoding = Encoding.GetEncoding(CodePage)
             Dim Names As New List(Of String), Types As New List(Of Char), Lengths As New List(Of Integer)
             Dim Position As Integer = 32
