@@ -9,7 +9,6 @@ Public Class Ui
 
     Public Shared Function Run(ByVal UserStep As Action(Of Form)) As Boolean
         Messages.Clear()
-        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", "true")
         ' Two timers: Mono does not raise a timer's Tick again while its handler runs, and the
         ' step's handler waits inside the dialog's message boxes.
         Dim Boxes As New Timer With {.Interval = 50}
