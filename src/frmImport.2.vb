@@ -400,7 +400,7 @@ Partial Public Class frmImport
                     ValueFieldString = CorrectNull(ROw(Fields(i)), "0")
                     If IsNumeric(ValueFieldString) Then
                         ValueFieldString = CDec(ValueFieldString) / 100
-                        ValueFieldString = Lanlerix.Controls.ControlHelp.GetFormatToDB(GetType(Decimal).Name, ROw(Fields(i)))
+                        ValueFieldString = Lanlerix.Controls.ControlHelp.GetFormatToDB(GetType(Decimal).Name, CDec(ValueFieldString))
                     Else
                         ValueFieldString = 0
                     End If

@@ -66,7 +66,7 @@ CREATE TABLE szkolenia (id, nazwa); CREATE TABLE szkolenia_prac (prac_id, SZKOLE
 CREATE TABLE umowyzlecenia (id INTEGER, prac_id INTEGER, TEMAT TEXT, ZUS, UbezpSpol_EMER, UbezpSpol_RENT, UbezpSpol_CHOR, UbezpSpol_WYPAD, UbezpSpol_ZDROW, ubezpspol_FPFGSP, data0 DATE, data1 DATE, data2 DATE, data3 DATE,
  data4 DATE, data5 DATE, wzorzec TEXT, NUMER TEXT, OKRES_ID, bruttovat, stawkavat, vat, zus_skl1 INTEGER, zus_skl2, zus_skl3, zus_skl4, zus_skl5, zus_skl6, kwota0 DOUBLE, kwota1, kwota2, kwota3, kwota4, kwota5, kwota6,
  zus_skladki, zus_zdrowotne1, zus_zdrowotne2, zus_zdrowotne, rodzaj);
-INSERT INTO umowyzlecenia (id, prac_id, TEMAT, wzorzec, NUMER, zus_skl1, kwota0) VALUES (1, 2, 'Remont', 'UZ2', '1/2024', 976, 1000);
+INSERT INTO umowyzlecenia (id, prac_id, TEMAT, wzorzec, NUMER, stawkavat, zus_skl1, kwota0) VALUES (1, 2, 'Remont', 'UZ2', '1/2024', 2300, 976, 1000);
 CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);" & Extra
     End Function
 
@@ -94,7 +94,7 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);" & Extra
             Assert.Equal({"2004|16|160|0|2", "2005|10|160|120|4", "2020|0|208|0|4"}, H.Rows("Kadry", "SELECT rok_id, Z_ZESZLEGO, NALEZNY, POZOSTALO, UrlopNaNiedyspozcyje FROM urlopy ORDER BY rok_id"))
             Assert.Equal({"1|2024|3|21|168|160|8|0"}, H.Rows("Kadry", "SELECT prac_id, rok, miesiac, DniPrzepracowane, GodzinyRazem, GodzinyNormalne, Nadgodziny1, Nadgodziny0 FROM obecnosci"))
             Assert.Equal({"1|33|17", "2|10|0"}, H.Rows("Kadry", "SELECT prac_id, chorobowew, chorobowez FROM dnizasilkowe ORDER BY prac_id"))
-            Assert.Equal({"2|9.76|1000|2"}, H.Rows("Kadry", "SELECT prac_id, ZUSSKL_emer, KWOTA_brutto, rodzaj FROM umowyzleceniarachunki"))
+            Assert.Equal({"2|9.76|23|1000|2"}, H.Rows("Kadry", "SELECT prac_id, ZUSSKL_emer, KWOTA_stawkavat, KWOTA_brutto, rodzaj FROM umowyzleceniarachunki"))
             Assert.Equal({"0|KJU - Usługi Kowalski Jan|KJU|15"}, H.Rows("Firma", "SELECT archiwum, NAZWA, NAZWA_SKROCONA, nkp FROM firma"))
             Assert.Equal({"1|Główna", "4|Boczna"}, H.Rows("Firma", "SELECT typ, ULICA FROM adresy ORDER BY typ"))
             Assert.Equal({"1|12 3456"}, H.Rows("Firma", "SELECT status, nr_konta FROM FIRMAKONTA"))
