@@ -404,7 +404,11 @@ Partial Public Class frmImport
             InsertString &= "'" & SqlText(T.Rows(i).Item("N_LK")) & "',"
             InsertString &= "'" & SqlText(T.Rows(i).Item("WOJEWODZ")) & "',"
             InsertString &= "'" & SqlText(T.Rows(i).Item("POCZTA")) & "',"
-            InsertString &= "'" & Formating.ToDBDate(CDate(T.Rows(i).Item("ROZP_PR")), False) & "',"
+            If IsDBNull(T.Rows(i).Item("ROZP_PR")) Then
+                InsertString &= "null,"
+            Else
+                InsertString &= "'" & Formating.ToDBDate(CDate(T.Rows(i).Item("ROZP_PR")), False) & "',"
+            End If
             InsertString &= "'" & SqlText(T.Rows(i).Item("STANOWISKO")) & "',"
             ' WYMIAR_CZ is a fraction such as "1/2", which gives ETAT 1 and ETAT1 2. The pair is
             ' built in wymstring first, so a failure on the second part leaves InsertString
