@@ -299,6 +299,7 @@ Partial Public Class frmImport
         ' The builder derives the INSERT from SQlD, so SQlD must select from the destination table
         ' using the column names in FieldsD.
         Dim Bd As New System.Data.SqlClient.SqlCommandBuilder(A)
+        A.ContinueUpdateOnError = True
         sqlC.Open()
         Dim SqlDS As New DataTable
         ' Fill loads the existing destination rows as unchanged, so Update sends only the rows
@@ -323,12 +324,16 @@ Partial Public Class frmImport
             End If
             SqlDS.Rows.Add(RowDestination)
             ' Rows accumulate in SqlDS and are sent to SQL Server only at progress points and
-            ' after the last row. A failed batch is logged under the ID of the row just added, and
-            ' its unsent rows stay pending for the next Update.
+            ' after the last row. Each row the server refuses is logged under its own ID and
+            ' dropped, so the next Update does not send it again; any other failure is logged
+            ' under the ID of the row just added.
             If (k > 0 AndAlso (k Mod ReportProgres = 0)) Or k = CountRow - 1 Then
                 Try
                     A.Update(SqlDS)
-
+                    For Each RowFailed As DataRow In SqlDS.GetErrors()
+                        Me.ImportRowError(RowFailed.RowError, RowFailed)
+                        RowFailed.RejectChanges()
+                    Next
                 Catch ex As Exception
                     Me.ImportRowError(ex.Message, RowDestination)
                 End Try

@@ -132,11 +132,17 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);" & Extra
         End Using
     End Sub
 
+    ''' <summary>A wrong date and a row that the server refuses are each logged once; the rows after them are imported.</summary>
     <Fact>
-    Public Sub AWrongDateIsLoggedOnceAndTheImportEndsWithErrors()
+    Public Sub RowErrorsAreLoggedOnceAndTheImportEndsWithErrors()
         Using H As New Host
-            Import(H, False, $"INSERT INTO prac_hiszatr (prac_id, ZAKLADNAZWA, okres_do) VALUES (1, 'Huta', {D("1899-12-30")});", "Import zakończony z błędami.Sprawdź plik 'ImportError.txt'")
-            Assert.Single(Text.RegularExpressions.Regex.Matches(File.ReadAllText("ImportError.txt"), "Wrong date"))
+            Import(H, False, $"INSERT INTO prac_hiszatr (prac_id, ZAKLADNAZWA, okres_do) VALUES (1, 'Huta', {D("1899-12-30")});
+INSERT INTO wypadki (id, OPIS) VALUES (1, 'Upadek'); INSERT INTO wypadki (id, OPIS) VALUES (1, 'Skaleczenie'); INSERT INTO wypadki (id, OPIS) VALUES (2, 'Oparzenie');", "Import zakończony z błędami.Sprawdź plik 'ImportError.txt'")
+            Dim Logged As String = File.ReadAllText("ImportError.txt")
+            Assert.Single(Text.RegularExpressions.Regex.Matches(Logged, "Wrong date"))
+            Assert.Single(Text.RegularExpressions.Regex.Matches(Logged, "Section : Wypadki, ID: 1"))
+            Assert.Equal(2, Text.RegularExpressions.Regex.Matches(Logged, "Section : ").Count)
+            Assert.Equal({"1|Upadek", "2|Oparzenie"}, H.Rows("Kadry", "SELECT id, OPIS FROM wypadki ORDER BY id"))
         End Using
     End Sub
 
