@@ -279,12 +279,14 @@ Partial Public Class frmImport
         End If
 
         ' The six family-allowance components are consecutive ids from ID3 and map onto 248..253.
-        ' For example, ID3=200 maps 200..205 to 248..253. The loop also runs when ID3 is 0 after
-        ' the message, and then it remaps skl_id 0..5.
-        For i = 0 To 5
-            Query3 = "UPDATE PlacePracownicySkladniki SET skl_id=" & CStr(248 + i) & ",typ=1 WHERE skl_id=" & CStr(ID3 + i)
-            ADONET.ExecuteQuery(CnKadry, Query3)
-        Next
+        ' For example, ID3=200 maps 200..205 to 248..253. When ID3 is 0, after the message,
+        ' nothing is remapped.
+        If ID3 > 0 Then
+            For i = 0 To 5
+                Query3 = "UPDATE PlacePracownicySkladniki SET skl_id=" & CStr(248 + i) & ",typ=1 WHERE skl_id=" & CStr(ID3 + i)
+                ADONET.ExecuteQuery(CnKadry, Query3)
+            Next
+        End If
 
         ' Zasiłek postojowy do zasiłków (grupa 36) 
         Query3 = "UPDATE PlacePracownicySkladniki SET skl_id=36,typ=1 WHERE skl_id=159"
@@ -362,10 +364,12 @@ Partial Public Class frmImport
             MsgBox("Nie znaleziono dodatków do zasiłków rodzinnych", MsgBoxStyle.Information)
         End If
 
-        For i = 0 To 5
-            Query3 = "UPDATE PL_OBLICZONE SET skl_id=" & CStr(248 + i) & " WHERE skl_id=" & CStr(ID3 + i)
-            ADONET.ExecuteQuery(CnKadry, Query3)
-        Next
+        If ID3 > 0 Then
+            For i = 0 To 5
+                Query3 = "UPDATE PL_OBLICZONE SET skl_id=" & CStr(248 + i) & " WHERE skl_id=" & CStr(ID3 + i)
+                ADONET.ExecuteQuery(CnKadry, Query3)
+            Next
+        End If
 
         ' Zasiłek postojowy do zasiłków (grupa 36) 
         Query3 = "UPDATE PL_OBLICZONE SET skl_id=36 WHERE skl_id=159"

@@ -38,8 +38,8 @@ INSERT INTO PL_OKRESY (id, NAZWA, PODSTAWOWY, ZAMKNIETY, TYP, MIESIAC, ROK) VALU
 CREATE TABLE pl_skl (id INTEGER, GRUPA_ID INTEGER, NAZWA TEXT, SYSTEMOWY, OBLICZANY_PROG, FOR_ALL, VISIBLE, STALY, POZIOM, TRAKTUJ_JAKO INTEGER, DEC_URLOP, DEC_CHOROBA, POTRACENIE, KONTROLA, ZUS_KOD, ZAOKR, srd_chor_typ, Typ_zaokres,
  DOD_NETTO, DOD_BRUTTO, DOD_PODSTOPOD, DOD_DOWYPLATY, DOD_ZUS1, DOD_ZUS2, DOD_ZUS3, DOD_ZUS4, DOD_SRDURLOP, DOD_SRDDCHOROBA, DOD_Stazpracy, DOD_PREMIA, DOD_POTRWYPLATY, DOD_POM1, DOD_POM2, DOD_POM3, DOD_POM4, DOD_POM5,
  DOD_POM6, DOD_POM7, DOD_POM8, DOD_POM9, DOD_POM10, WART_KWOTA TEXT);
-INSERT INTO pl_skl (id, GRUPA_ID, NAZWA, TRAKTUJ_JAKO, WART_KWOTA) VALUES (180, 3, 'Premia', 0, '12.5');
-CREATE TABLE PL_DEFPL_PRAC (prac_id INTEGER, wyplata_nr INTEGER, skl_id INTEGER); INSERT INTO PL_DEFPL_PRAC VALUES (1, 1, 180);
+INSERT INTO pl_skl (id, GRUPA_ID, NAZWA, TRAKTUJ_JAKO, WART_KWOTA) VALUES (180, 3, 'Premia', 0, '12.5'); INSERT INTO pl_skl (id, GRUPA_ID, NAZWA, TRAKTUJ_JAKO) VALUES (2, 1, 'Zasadnicza', 0);
+CREATE TABLE PL_DEFPL_PRAC (prac_id INTEGER, wyplata_nr INTEGER, skl_id INTEGER); INSERT INTO PL_DEFPL_PRAC VALUES (1, 1, 180); INSERT INTO PL_DEFPL_PRAC VALUES (1, 1, 2);
 CREATE TABLE PL_OBLICZONE (PRAC_ID INTEGER, OKRES_ID INTEGER, SKL_ID INTEGER, SKL_wartosc DOUBLE);
 INSERT INTO PL_OBLICZONE VALUES (1, 1, 4, 21); INSERT INTO PL_OBLICZONE VALUES (1, 1, 8, 168); INSERT INTO PL_OBLICZONE VALUES (1, 1, 9, 160);
 INSERT INTO PL_OBLICZONE VALUES (1, 1, 10, 8); INSERT INTO PL_OBLICZONE VALUES (1, 1, 180, 500);
@@ -122,13 +122,19 @@ CREATE TABLE zus_dok (typ, p1, p2, p3, p4, pdata1 DATE, wystaw, bylo);" & Extra
         End Using
     End Sub
 
-    <Fact>
-    Public Sub RenumberedPayComponentKeepsTheEmployeesReferences()
+    ''' <summary>
+    ''' References to the renumbered component follow it to 1180; the six family-allowance ids from
+    ''' the component treated as 167 move to 248..253, and with no such component every id stays.
+    ''' </summary>
+    <Theory>
+    <InlineData("", 2, 4)>
+    <InlineData("UPDATE pl_skl SET TRAKTUJ_JAKO = 167 WHERE id = 2;", 248, 250)>
+    Public Sub PayComponentReferencesFollowTheirComponents(ByVal Extra As String, ByVal BasicId As Integer, ByVal AttendanceId As Integer)
         Using H As New Host
-            Import(H, False)
+            Import(H, False, Extra)
             Assert.Equal({"180|Składnik hosta", "1180|Premia"}, H.Rows("Kadry", "SELECT id, NAZWA FROM placeskladniki ORDER BY id"))
-            Assert.Equal({"1180"}, H.Rows("Kadry", "SELECT skl_id FROM PlacePracownicySkladniki"))
-            Assert.Equal({"1180|500"}, H.Rows("Kadry", "SELECT SKL_ID, SKL_wartosc FROM PL_OBLICZONE WHERE SKL_wartosc = 500"))
+            Assert.Equal({"1180", CStr(BasicId)}, H.Rows("Kadry", "SELECT skl_id FROM PlacePracownicySkladniki ORDER BY id"))
+            Assert.Equal({CStr(AttendanceId), "8", "9", "10", "1180"}, H.Rows("Kadry", "SELECT SKL_ID FROM PL_OBLICZONE ORDER BY id"))
         End Using
     End Sub
 
