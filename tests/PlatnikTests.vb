@@ -1,5 +1,5 @@
 Public Class PlatnikTests
-    ''' <summary>The Płatnik tables that tabs 2 and 3 read, with two insured persons and a payer; {0} and {1} are dates.</summary>
+    ''' <summary>The Płatnik tables that tabs 2 and 3 read, with two insured persons and a payer, each with addresses; {0} and {1} are dates.</summary>
     Public Const Source As String = "
 CREATE TABLE UBEZP_IDENT (ID_UBEZPIECZONY int, NAZWISKO nvarchar(50), IMIEPIERW nvarchar(50), DATAURODZ datetime, PESEL nvarchar(11), NIP nvarchar(10), RODZDOK int, SERIANRDOK nvarchar(20));
 INSERT INTO UBEZP_IDENT VALUES (7, 'Kowalska', 'Anna', {0}, '80050612345', '1111111111', 1, 'ABC123456');
@@ -7,8 +7,10 @@ INSERT INTO UBEZP_IDENT VALUES (9, 'Nowak', 'Jan', {1}, '75010254321', '22222222
 CREATE TABLE UBEZP_adres (ID_UBEZPIECZONY int, TYP_ADRESU nvarchar(1), KODPOCZTOWY nvarchar(6), MIEJSCOWOSC nvarchar(50), GMINA nvarchar(50), ULICA nvarchar(50), NUMERDOMU nvarchar(10), NUMERLOKALU nvarchar(10), TELEFON nvarchar(20), FAKS nvarchar(20));
 INSERT INTO UBEZP_adres VALUES (7, 'Z', '00-001', 'Warszawa', 'Śródmieście', 'Długa', '1', '2', '111', '112');
 INSERT INTO UBEZP_adres VALUES (9, 'Z', '30-001', 'Kraków', 'Kraków', 'Krótka', '3', '', '333', '');
-INSERT INTO UBEZP_adres VALUES (1, 'S', '60-001', 'Poznań', 'Poznań', 'Firmowa', '10', '', '600', '601');
-INSERT INTO UBEZP_adres VALUES (1, 'K', '60-002', 'Poznań', 'Poznań', 'Pocztowa', '20', '5', '602', '');
+INSERT INTO UBEZP_adres VALUES (7, 'K', '00-950', 'Warszawa', 'Śródmieście', 'Listowa', '4', '', '113', '');
+CREATE TABLE PLATN_ADRES (ID_PLATNIK int, TYP_ADRESU nvarchar(1), KODPOCZTOWY nvarchar(6), MIEJSCOWOSC nvarchar(50), GMINA nvarchar(50), ULICA nvarchar(50), NUMERDOMU nvarchar(10), NUMERLOKALU nvarchar(10), TELEFON nvarchar(20), FAKS nvarchar(20));
+INSERT INTO PLATN_ADRES VALUES (1, 'S', '60-001', 'Poznań', 'Poznań', 'Firmowa', '10', '', '600', '601');
+INSERT INTO PLATN_ADRES VALUES (1, 'K', '60-002', 'Poznań', 'Poznań', 'Pocztowa', '20', '5', '602', '');
 CREATE TABLE PLATNIK (ID int, NAZWASKR nvarchar(50));
 INSERT INTO PLATNIK VALUES (1, 'PŁATNIK');
 CREATE TABLE PLATN_IDENT (ID_PLATNIK int, NIP nvarchar(10), REGON nvarchar(14), NAZWAFIRMA nvarchar(100));
