@@ -265,7 +265,6 @@ Partial Public Class frmImport
                 RowDestination(DestinationField) = FieldsValue(i)
             Catch ex As Exception
                 MsgBox("Błąd popraw ")
-                Stop
             End Try
         Next
     End Sub
