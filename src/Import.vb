@@ -501,12 +501,13 @@ Public Class Import
     ''' Returns True only when the dialog ended with OK. Cancel and a failed import both give False.
     ''' </summary>
     Public Function Execute(ByVal DbFirma As String, ByVal DbKadry As String, ByVal DbKadryCommon As String, ByVal DbBiznesmenCommon As String) As Boolean
-        Dim frm As New frmImport
-        frm.FirmaDatabaseName = DbFirma
-        frm.KadryDatabaseName = DbKadry
-        frm.KadryCommonDatabaseName = DbKadryCommon
-        frm.CommonDatabaseName = DbBiznesmenCommon
-        frm.ShowDialog()
-        Return CBool(IIf(frm.DialogResult = DialogResult.OK, True, False))
+        Using frm As New frmImport
+            frm.FirmaDatabaseName = DbFirma
+            frm.KadryDatabaseName = DbKadry
+            frm.KadryCommonDatabaseName = DbKadryCommon
+            frm.CommonDatabaseName = DbBiznesmenCommon
+            frm.ShowDialog()
+            Return CBool(IIf(frm.DialogResult = DialogResult.OK, True, False))
+        End Using
     End Function
 End Class
