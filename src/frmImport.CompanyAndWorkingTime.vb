@@ -83,28 +83,28 @@ Partial Public Class frmImport
         StatusTable = "Wyposażenie"
         Dim _Query As String = "SELECT * FROM f_wyp"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery As String = "SELECT * FROM Wyposazenie"
 
         Kolumny = "id"
-        KolumnyLewo = (Kolumny & ",nazwa").Split(",")
-        KolumnyPrawo = (Kolumny & ",name").Split(",")
+        KolumnyZrodla = (Kolumny & ",nazwa").Split(",")
+        KolumnyCelu = (Kolumny & ",name").Split(",")
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub
 
     Private Sub ImportWyposazeniePrac()
         StatusTable = "Wyposażenie pracowników"
         Dim _Query As String = "SELECT * FROM prac_wyp"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM PracownicyWyposazenie"
 
         Kolumny = "prac_id,WYP_ID,ILOSC"
-        KolumnyLewo = (Kolumny & "").Split(",")
-        KolumnyPrawo = (Kolumny & "").Split(",")
+        KolumnyZrodla = (Kolumny & "").Split(",")
+        KolumnyCelu = (Kolumny & "").Split(",")
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub
 
     Private Sub ImportFirma()
@@ -115,13 +115,13 @@ Partial Public Class frmImport
         ADONET.ExecuteQuery(CnFirma, "DELETE FROM firma")
 
         Dim Query As String
-        Dim KolumnyLewo() As String, KolumnyPrawo() As String
+        Dim KolumnyZrodla() As String, KolumnyCelu() As String
         Dim czyWlasna As Boolean = False
         ' Only the first non-archived row decides the name order. If there is no such row,
         ' NAZWA comes before NAZWA1.
-        Dim TabelaPrawo As DataTable = OleGetQuery(AccesCN, "SELECT RODZAJ FROM firma WHERE archiwum=0")
-        If TabelaPrawo.Rows.Count > 0 Then
-            If TabelaPrawo.Rows(0).Item(0) = 1 Then
+        Dim TabelaRodzaj As DataTable = OleGetQuery(AccesCN, "SELECT RODZAJ FROM firma WHERE archiwum=0")
+        If TabelaRodzaj.Rows.Count > 0 Then
+            If TabelaRodzaj.Rows(0).Item(0) = 1 Then
                 czyWlasna = True
             End If
         End If
@@ -144,9 +144,9 @@ Partial Public Class frmImport
 
         ' The shared prefix keeps both lists the same length. nazwaskr goes to NAZWA_SKROCONA
         ' and nfz goes to nkp.
-        KolumnyPrawo = (Kolumny & ",nazwaskr,nfz").Split(",")
-        KolumnyLewo = (Kolumny & ",NAZWA_SKROCONA,nkp").Split(",")
-        ImportTable(Query, AddQuery, KolumnyPrawo, KolumnyLewo)
+        KolumnyZrodla = (Kolumny & ",nazwaskr,nfz").Split(",")
+        KolumnyCelu = (Kolumny & ",NAZWA_SKROCONA,nkp").Split(",")
+        ImportTable(Query, AddQuery, KolumnyZrodla, KolumnyCelu)
         ' This runs after the import and prefixes the short name to the current row of kind 1,
         ' so "ABC" and "Firma" become "ABC - Firma". Running it again without reimporting adds
         ' the prefix a second time.
@@ -158,17 +158,17 @@ Partial Public Class frmImport
         StatusTable = "Dane firmy - adresy"
         Dim _Query As String = "SELECT * FROM firma_adresy"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM adresy"
 
         Kolumny = "id,KOD,MIASTO,GMINADZIELNICA,POWIAT,ULICA,NRDOMU,NRMIESZKANIA,WOJEWODZTWO,POCZTA,TELEFON,fax"
         ' Lists are paired by position, with the third ImportTable argument naming source
         ' columns and the fourth naming destination columns. The source id therefore fills
         ' both id and typ, and kod_gminy fills GMINA_KOD.
-        KolumnyLewo = (Kolumny & ",id,kod_gminy").Split(",")
-        KolumnyPrawo = (Kolumny & ",typ,GMINA_KOD").Split(",")
+        KolumnyZrodla = (Kolumny & ",id,kod_gminy").Split(",")
+        KolumnyCelu = (Kolumny & ",typ,GMINA_KOD").Split(",")
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
         ' typ was filled from the source id in the mapping above. Ids 1 to 3 keep that value,
         ' and every higher id collapses to 4, so ids 5 and 9 both end up with typ 4.
         _Query = "UPDATE adresy SET typ=4 WHERE typ>3"
@@ -180,33 +180,33 @@ Partial Public Class frmImport
         StatusTable = "Dane firmy - konta"
         Dim _Query As String = "SELECT * FROM firma_rachbank"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM FIRMAKONTA"
 
         Kolumny = "id,status"
-        KolumnyLewo = (Kolumny & ",numer").Split(",")
-        KolumnyPrawo = (Kolumny & ",nr_konta").Split(",")
+        KolumnyZrodla = (Kolumny & ",numer").Split(",")
+        KolumnyCelu = (Kolumny & ",nr_konta").Split(",")
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub
 
     Private Sub ImportNieobecnosci()
         StatusTable = "Nieobecnosci"
         Dim _Query As String = "SELECT * FROM kal_nieobec"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM nieobecnosci"
 
         Kolumny = "prac_id,DATA_OD,DATA_DO,TYP,PLATNA_ROK,PLATNA_MIES,KodChoroby,kodnieobecnosci,DEC_TYP"
         ' PLATNA_ROK and PLATNA_MIES are each copied twice, to the start and the _END columns.
         ' godzin goes to godzinnbr.
-        KolumnyLewo = (Kolumny & ",PLATNA_ROK,PLATNA_MIES,godzin").Split(",")
-        KolumnyPrawo = (Kolumny & ",PLATNA_ROK_END,PLATNA_MIES_END,godzinnbr").Split(",")
+        KolumnyZrodla = (Kolumny & ",PLATNA_ROK,PLATNA_MIES,godzin").Split(",")
+        KolumnyCelu = (Kolumny & ",PLATNA_ROK_END,PLATNA_MIES_END,godzinnbr").Split(",")
         ' The two filter arrays are paired by index and must stay the same length.
         Dim FiltrKolumny() As String = {"1"}
         Dim FiltrWartosci() As String = {"PLATNA_W_CALOSCI"}
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo, FiltrKolumny, FiltrWartosci)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, FiltrKolumny, FiltrWartosci)
     End Sub
 
     Private Sub ImportNieobecnosciKorekta()
@@ -269,18 +269,18 @@ Partial Public Class frmImport
         _Query &= " PIVOT PL_OBLICZONE.SKL_ID In (4,8,9,10,11,12,13);"
 
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM obecnosci"
 
         Kolumny = "prac_id,rok,miesiac"
         ' The pairing is by position: 4 goes to DniPrzepracowane, 8 to GodzinyRazem, and so on
         ' through 13 to GodzinyNocne. The Max column is not copied.
-        KolumnyPrawo = (Kolumny & ",4,8,9,10,11,12,13").Split(",")
-        KolumnyLewo = (Kolumny & ",DniPrzepracowane,GodzinyRazem,GodzinyNormalne,Nadgodziny1,Nadgodziny2,Nadgodziny3,GodzinyNocne").Split(",")
+        KolumnyZrodla = (Kolumny & ",4,8,9,10,11,12,13").Split(",")
+        KolumnyCelu = (Kolumny & ",DniPrzepracowane,GodzinyRazem,GodzinyNormalne,Nadgodziny1,Nadgodziny2,Nadgodziny3,GodzinyNocne").Split(",")
         Dim FiltrKolumny() As String = {"0"}
         Dim FiltrWartosci() As String = {"Nadgodziny0"}
 
-        ImportTable(_Query, AddQuery, KolumnyPrawo, KolumnyLewo, FiltrKolumny, FiltrWartosci)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, FiltrKolumny, FiltrWartosci)
     End Sub
 
     Private Sub ImportUrlopy2004()
@@ -441,15 +441,15 @@ Partial Public Class frmImport
         ' destination.
         Dim _Query As String = "SELECT prac_id,DATA,DATAOD,DATADO,DANE as dane1 FROM prac_sp"
         Dim Kolumny As String
-        Dim KolumnyPrawo(), KolumnyLewo() As String
+        Dim KolumnyZrodla(), KolumnyCelu() As String
         Dim AddQuery = "SELECT * FROM prac_sp"
 
         Kolumny = "prac_id,DATA,DATAOD,DATADO,DANE1"
 
-        KolumnyLewo = (Kolumny & "").Split(",")
-        KolumnyPrawo = (Kolumny & "").Split(",")
+        KolumnyZrodla = (Kolumny & "").Split(",")
+        KolumnyCelu = (Kolumny & "").Split(",")
 
-        ImportTable(_Query, AddQuery, KolumnyLewo, KolumnyPrawo)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub
 
 End Class
