@@ -202,11 +202,11 @@ Partial Public Class frmImport
         ' godzin goes to godzinnbr.
         KolumnyZrodla = (Kolumny & ",PLATNA_ROK,PLATNA_MIES,godzin").Split(",")
         KolumnyCelu = (Kolumny & ",PLATNA_ROK_END,PLATNA_MIES_END,godzinnbr").Split(",")
-        ' The two filter arrays are paired by index and must stay the same length.
-        Dim FiltrKolumny() As String = {"1"}
-        Dim FiltrWartosci() As String = {"PLATNA_W_CALOSCI"}
+        ' The values and their columns are paired by index and must stay the same length.
+        Dim Wartosci() As String = {"1"}
+        Dim KolumnyWartosci() As String = {"PLATNA_W_CALOSCI"}
 
-        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, FiltrKolumny, FiltrWartosci)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, Wartosci, KolumnyWartosci)
     End Sub
 
     Private Sub ImportNieobecnosciKorekta()
@@ -277,10 +277,10 @@ Partial Public Class frmImport
         ' through 13 to GodzinyNocne. The Max column is not copied.
         KolumnyZrodla = (Kolumny & ",4,8,9,10,11,12,13").Split(",")
         KolumnyCelu = (Kolumny & ",DniPrzepracowane,GodzinyRazem,GodzinyNormalne,Nadgodziny1,Nadgodziny2,Nadgodziny3,GodzinyNocne").Split(",")
-        Dim FiltrKolumny() As String = {"0"}
-        Dim FiltrWartosci() As String = {"Nadgodziny0"}
+        Dim Wartosci() As String = {"0"}
+        Dim KolumnyWartosci() As String = {"Nadgodziny0"}
 
-        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, FiltrKolumny, FiltrWartosci)
+        ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu, Wartosci, KolumnyWartosci)
     End Sub
 
     Private Sub ImportUrlopy2004()
@@ -305,10 +305,10 @@ Partial Public Class frmImport
 
         AddKolumny = Kolumny & ""
         AddKolumnyArray = AddKolumny.Split(",")
-        Dim FiltrKolumny() As String = {"4"}
-        Dim FiltrWartosci() As String = {"UrlopNaNiedyspozcyje"}
+        Dim Wartosci() As String = {"4"}
+        Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
-        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, FiltrKolumny, FiltrWartosci)
+        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, Wartosci, KolumnyWartosci)
 
         ' Each employee's value is 4 minus the days of type 32 absences whose end date falls
         ' in the year. Absences of 1 and 2 days give 4 - 3 = 1, and more than 4 days gives a
@@ -347,10 +347,10 @@ Partial Public Class frmImport
 
         AddKolumny = Kolumny & ""
         AddKolumnyArray = AddKolumny.Split(",")
-        Dim FiltrKolumny() As String = {"4"}
-        Dim FiltrWartosci() As String = {"UrlopNaNiedyspozcyje"}
+        Dim Wartosci() As String = {"4"}
+        Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
-        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, FiltrKolumny, FiltrWartosci)
+        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, Wartosci, KolumnyWartosci)
         Query = "SELECT prac_id,4-SUM(data_do-data_od+1) as dni FROM kal_nieobec WHERE typ=32 and year(data_do)=2005 GROUP BY prac_id"
         Dim Tabela As DataTable = OleGetQuery(AccesCN, Query)
         For Each Row As DataRow In Tabela.Rows
@@ -384,10 +384,10 @@ Partial Public Class frmImport
 
         AddKolumny = Kolumny & ""
         AddKolumnyArray = AddKolumny.Split(",")
-        Dim FiltrKolumny() As String = {"4"}
-        Dim FiltrWartosci() As String = {"UrlopNaNiedyspozcyje"}
+        Dim Wartosci() As String = {"4"}
+        Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
-        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, FiltrKolumny, FiltrWartosci)
+        ImportTable(Query, AddQuery, KolumnyArray, AddKolumnyArray, Wartosci, KolumnyWartosci)
         ' Rok is inserted into the SQL text directly, so the caller must pass a plain year
         ' number.
         Query = "SELECT prac_id,4-SUM(data_do-data_od+1) as dni FROM kal_nieobec WHERE typ=32 and year(data_do)=" & Rok & "  GROUP BY prac_id"

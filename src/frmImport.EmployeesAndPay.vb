@@ -222,7 +222,7 @@ Partial Public Class frmImport
         StatusTable = "Płace pracowników"
         Dim Fields3, SelectQuery As String
         Dim QSource, QInsert2 As String
-        Dim Fields4(), QOleSelect(), Fields5(), Fields6() As String
+        Dim Fields4(), Values(), Fields5(), Fields6() As String
         Dim Tabsk As DataTable
         Dim i As Integer
         Dim blad As Long
@@ -235,9 +235,9 @@ Partial Public Class frmImport
         Fields4 = Fields3.Split(","c)
         Fields5 = Fields3.Split(","c)
         ' Paired by position with Fields6, which lists typ and wartosc.
-        QOleSelect = "0,0".Split(","c)
+        Values = "0,0".Split(","c)
         Fields6 = "typ,wartosc".Split(","c)
-        ImportTable(SelectQuery, QInsert2, Fields4, Fields5, QOleSelect, Fields6)
+        ImportTable(SelectQuery, QInsert2, Fields4, Fields5, Values, Fields6)
         QSource = "UPDATE placeskladniki SET GRUPA_ID=12 WHERE traktuj_jako=131"
         ADONET.ExecuteQuery(CurrentCN, QSource)
 
@@ -319,7 +319,7 @@ Partial Public Class frmImport
     Private Sub ImportObliczonePlace()
         StatusTable = "Obliczone płace"
         Dim Fields3, QInsert, SelectQuery As String
-        Dim Fields4(), QOleSelect(), Fields5(), Fields6() As String
+        Dim Fields4(), Values(), Fields5(), Fields6() As String
         Dim i As Integer
         Dim Tabsk As DataTable
         Dim blad As Long
@@ -331,9 +331,9 @@ Partial Public Class frmImport
         Fields3 = "PRAC_ID,OKRES_ID,SKL_ID,SKL_wartosc"
         Fields4 = (Fields3 & ",SKL_wartosc").Split(","c)
         Fields5 = (Fields3 & ",SKL_wartosc2").Split(","c)
-        QOleSelect = New String() {}
+        Values = New String() {}
         Fields6 = New String() {}
-        ImportTable(SelectQuery, QInsert, Fields4, Fields5, QOleSelect, Fields6)
+        ImportTable(SelectQuery, QInsert, Fields4, Fields5, Values, Fields6)
 
 
         For i = 0 To ErrorID.Count - 1
