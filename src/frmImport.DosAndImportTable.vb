@@ -9,11 +9,11 @@ Partial Public Class frmImport
 
     Private Sub ImportPracWspolDOS()
         StatusTable = "Współpracownicy"
-        Dim AM As System.Data.DataTable
+        Dim SourceTable As System.Data.DataTable
         Dim k As Integer
             Dim sqlS As String = "SELECT * FROM pwspol"
-            AM = OleGetQuery(DBaseCN, sqlS)
-            Dim Rec As Integer = AM.Rows.Count
+            SourceTable = OleGetQuery(DBaseCN, sqlS)
+            Dim Rec As Integer = SourceTable.Rows.Count
 
             Dim ReportProgres As Integer
             ' The step gives about 100 progress reports per table. For example, 250 rows gives 250
@@ -38,32 +38,32 @@ Partial Public Class frmImport
                 FieldsStrSQL = "INSERT INTO pracownicy (" & FieldsStr & ") "
                 FieldsStrSQL &= "VALUES ("
 
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NAZWISKO")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("IMIE_1")) & "',"
-                If IsDBNull(AM.Rows(k).Item("DATA_URODZ")) Then
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NAZWISKO")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("IMIE_1")) & "',"
+                If IsDBNull(SourceTable.Rows(k).Item("DATA_URODZ")) Then
                     FieldsStrSQL &= "null,"
                 Else
-                    FieldsStrSQL &= "'" & Formating.ToDBDate(CType(AM.Rows(k).Item("DATA_URODZ"), Date), False) & "',"
+                    FieldsStrSQL &= "'" & Formating.ToDBDate(CType(SourceTable.Rows(k).Item("DATA_URODZ"), Date), False) & "',"
 
                 End If
 
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("IMIE_2")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("IMIE_OJCA")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("IMIE_MATKI")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("MIEJSCE_UR")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("IMIE_2")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("IMIE_OJCA")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("IMIE_MATKI")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("MIEJSCE_UR")) & "',"
                 ' DOKRODZ is always 1 for imported rows.
                 FieldsStrSQL &= "1,"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("PESEL")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NIP")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("KOD_PT")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("MIEJSCOWOS")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("GMINA")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("POWIAT")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("ULICA")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("N_DM")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("N_LK")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("WOJEWODZ")) & "',"
-                FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("POCZTA")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("PESEL")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NIP")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("KOD_PT")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("MIEJSCOWOS")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("GMINA")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("POWIAT")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("ULICA")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("N_DM")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("N_LK")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("WOJEWODZ")) & "',"
+                FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("POCZTA")) & "',"
                 ' The fixed values are, in order: Prac_typ 0, Pracodawca_typ 2, NumerKartoteki 0
                 ' and ZUS_IDENTYFIKATOR 'P'.
                 FieldsStrSQL &= "0,"
@@ -94,11 +94,11 @@ Partial Public Class frmImport
         ExecuteQuery(CurrentCN, "UPDATE firma SET archiwum=1", False)
 
 
-        Dim AM As System.Data.DataTable
+        Dim SourceTable As System.Data.DataTable
         Dim k As Integer
         Dim sqlS As String = "SELECT FIRMA,NIP,NSKROT,REGON,DROZP,ORGREJ,NZWREJ,NRWREJ,NRNFZ,EKD FROM setpl"
-        AM = OleGetQuery(DBaseCN, sqlS)
-        Dim Rec As Integer = AM.Rows.Count
+        SourceTable = OleGetQuery(DBaseCN, sqlS)
+        Dim Rec As Integer = SourceTable.Rows.Count
 
         Dim ReportProgres As Integer
         Select Case Rec
@@ -116,21 +116,21 @@ Partial Public Class frmImport
             FieldsStrSQL = "INSERT INTO firma (" & FieldsStr & ") "
             FieldsStrSQL &= "VALUES ("
 
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("FIRMA")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NIP")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NSKROT")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("REGON")) & "',"
-            If IsDBNull(AM.Rows(k).Item("DROZP")) Then
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("FIRMA")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NIP")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NSKROT")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("REGON")) & "',"
+            If IsDBNull(SourceTable.Rows(k).Item("DROZP")) Then
                 FieldsStrSQL &= "null,"
             Else
-                FieldsStrSQL &= "'" & Formating.ToDBDate(CType(AM.Rows(k).Item("DROZP"), Date), False) & "',"
+                FieldsStrSQL &= "'" & Formating.ToDBDate(CType(SourceTable.Rows(k).Item("DROZP"), Date), False) & "',"
 
             End If
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("ORGREJ")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NZWREJ")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NRWREJ")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NRNFZ")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("EKD")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("ORGREJ")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NZWREJ")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NRWREJ")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NRNFZ")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("EKD")) & "',"
             FieldsStrSQL &= "0"
             FieldsStrSQL &= ")"
 
@@ -145,11 +145,11 @@ Partial Public Class frmImport
 
     Private Sub ImportFirmaAdresyDOS()
         StatusTable = "Dane firmy - adresy"
-        Dim AM As System.Data.DataTable
+        Dim SourceTable As System.Data.DataTable
         Dim k As Integer
         Dim sqlS As String = "SELECT WOJEWODZ,POWIAT,GMINA,KODGMINY,ULICA,NRDM,NRLK,MIEJSCOWOS,KOD_PT,POCZTA FROM setpl"
-        AM = OleGetQuery(DBaseCN, sqlS)
-        Dim Rec As Integer = AM.Rows.Count
+        SourceTable = OleGetQuery(DBaseCN, sqlS)
+        Dim Rec As Integer = SourceTable.Rows.Count
 
         Dim ReportProgres As Integer
         Select Case Rec
@@ -170,16 +170,16 @@ Partial Public Class frmImport
             ' Company addresses are stored with typ 1.
             FieldsStrSQL &= "1,"
 
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("WOJEWODZ")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("POWIAT")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("GMINA")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("KODGMINY")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("ULICA")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NRDM")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NRLK")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("MIEJSCOWOS")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("KOD_PT")) & "',"
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("POCZTA")) & "'"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("WOJEWODZ")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("POWIAT")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("GMINA")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("KODGMINY")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("ULICA")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NRDM")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NRLK")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("MIEJSCOWOS")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("KOD_PT")) & "',"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("POCZTA")) & "'"
 
             FieldsStrSQL &= ")"
 
@@ -193,11 +193,11 @@ Partial Public Class frmImport
 
     Private Sub ImportFirmaKontaDOS()
         StatusTable = "Dane firmy - konta"
-        Dim AM As System.Data.DataTable
+        Dim SourceTable As System.Data.DataTable
         Dim k As Integer
         Dim sqlS As String = "SELECT NR_KONTA_B FROM setpl"
-        AM = OleGetQuery(DBaseCN, sqlS)
-        Dim Rec As Integer = AM.Rows.Count
+        SourceTable = OleGetQuery(DBaseCN, sqlS)
+        Dim Rec As Integer = SourceTable.Rows.Count
 
         Dim ReportProgres As Integer
         Select Case Rec
@@ -215,7 +215,7 @@ Partial Public Class frmImport
             FieldsStrSQL = "INSERT INTO firmakonta (nr_konta,status) "
             FieldsStrSQL &= "VALUES ("
 
-            FieldsStrSQL &= "'" & SqlText(AM.Rows(k).Item("NR_KONTA_B")) & "',0"
+            FieldsStrSQL &= "'" & SqlText(SourceTable.Rows(k).Item("NR_KONTA_B")) & "',0"
             FieldsStrSQL &= ")"
 
             ExecuteQuery(CurrentCN, FieldsStrSQL, False)
@@ -291,21 +291,21 @@ Partial Public Class frmImport
     ''' overrides a copied value for the same column.
     ''' </summary>
     Private Sub ImportTable(ByVal SqlS As String, ByVal SQlD As String, ByVal FieldsS() As String, ByVal FieldsD() As String, Optional ByVal Values() As String = Nothing, Optional ByVal FIeldsD2() As String = Nothing)
-        Dim AM As System.Data.DataTable = OleGetQuery(AccesCN, SqlS)
+        Dim SourceTable As System.Data.DataTable = OleGetQuery(AccesCN, SqlS)
         Dim sqlC As New System.Data.SqlClient.SqlConnection(Me.CurrentCN)
-        Dim A As New System.Data.SqlClient.SqlDataAdapter
-        A.SelectCommand = New SqlClient.SqlCommand(SQlD, sqlC)
+        Dim Adapter As New System.Data.SqlClient.SqlDataAdapter
+        Adapter.SelectCommand = New SqlClient.SqlCommand(SQlD, sqlC)
         ' The builder derives the INSERT from SQlD, so SQlD must select from the destination table
         ' using the column names in FieldsD.
-        Dim Bd As New System.Data.SqlClient.SqlCommandBuilder(A)
-        A.ContinueUpdateOnError = True
+        Dim Builder As New System.Data.SqlClient.SqlCommandBuilder(Adapter)
+        Adapter.ContinueUpdateOnError = True
         sqlC.Open()
         Dim SqlDS As New DataTable
         ' Fill loads the existing destination rows as unchanged, so Update sends only the rows
         ' added below.
-        A.Fill(SqlDS)
+        Adapter.Fill(SqlDS)
 
-        Dim CountRow As Integer = AM.Rows.Count
+        Dim CountRow As Integer = SourceTable.Rows.Count
         Dim ReportProgres As Integer
         Select Case CountRow
             Case Is < 100
@@ -317,7 +317,7 @@ Partial Public Class frmImport
         For k As Integer = 0 To CountRow - 1
             Dim RowDestination As System.Data.DataRow
             RowDestination = SqlDS.NewRow
-            Me.CopyRow(AM.Rows(k), RowDestination, FieldsS, FieldsD)
+            Me.CopyRow(SourceTable.Rows(k), RowDestination, FieldsS, FieldsD)
             If Not FIeldsD2 Is Nothing Then
                 Me.CopyRowValue(RowDestination, Values, FIeldsD2)
             End If
@@ -328,7 +328,7 @@ Partial Public Class frmImport
             ' under the ID of the row just added.
             If (k > 0 AndAlso (k Mod ReportProgres = 0)) Or k = CountRow - 1 Then
                 Try
-                    A.Update(SqlDS)
+                    Adapter.Update(SqlDS)
                     For Each RowFailed As DataRow In SqlDS.GetErrors()
                         Me.ImportRowError(RowFailed.RowError, RowFailed)
                         RowFailed.RejectChanges()
@@ -344,7 +344,7 @@ Partial Public Class frmImport
         sqlC.Close()
     End Sub
     Private Sub ImportTable(ByVal SqlS As String, ByVal SQlInsert As String, ByVal Fields() As String, Optional ByVal IdentyTable As String = "")
-        Dim AM As System.Data.DataTable
+        Dim SourceTable As System.Data.DataTable
         Dim SqlIdentity As String
         SqlIdentity = ""
         If IdentyTable <> "" Then
@@ -352,9 +352,9 @@ Partial Public Class frmImport
             ' it. The OFF statement runs once, after the loop.
             SqlIdentity = "SET IDENTITY_INSERT " & IdentyTable & " ON" & vbCrLf
         End If
-        AM = OleGetQuery(AccesCN, SqlS)
+        SourceTable = OleGetQuery(AccesCN, SqlS)
 
-        Dim Rec As Integer = AM.Rows.Count
+        Dim Rec As Integer = SourceTable.Rows.Count
 
         Dim ReportProgres As Integer
         Select Case Rec
@@ -363,23 +363,23 @@ Partial Public Class frmImport
             Case Else
                 ReportProgres = Rec \ 100
         End Select
-        Dim Row As Integer
+        Dim RowsAffected As Integer
         Dim Sql As String
 
         RecordTimeStart()
         For i As Integer = 0 To Rec - 1
-            Sql = Me.UpdateInsert(SqlIdentity & SQlInsert, Fields, AM.Rows(i))
+            Sql = Me.UpdateInsert(SqlIdentity & SQlInsert, Fields, SourceTable.Rows(i))
 
-            Row = Lanlerix.Common.ADONET.ExecuteQuery(CurrentCN, Sql, False)
+            RowsAffected = Lanlerix.Common.ADONET.ExecuteQuery(CurrentCN, Sql, False)
             ' The retry applies only to placeskladniki, and only when ExecuteQuery returns 0 for
             ' the first attempt.
-            If Row = 0 And IdentyTable = "placeskladniki" Then
+            If RowsAffected = 0 And IdentyTable = "placeskladniki" Then
                 ' The retry rewrites the statement's first value, the source ID, by prefixing the
                 ' digit 1. For example, "(25 ," becomes "(125 ,". This only matches when SQlInsert
                 ' starts its VALUES list with that ID followed by " ,". The original ID is kept in
                 ' ErrorID.
-                Sql = Sql.Replace("(" & AM.Rows(i).Item(0).ToString.Trim & " ,", "(1" & AM.Rows(i).Item(0).ToString.Trim & " ,")
-                ErrorID.Add(AM.Rows(i).Item(0).ToString.Trim)
+                Sql = Sql.Replace("(" & SourceTable.Rows(i).Item(0).ToString.Trim & " ,", "(1" & SourceTable.Rows(i).Item(0).ToString.Trim & " ,")
+                ErrorID.Add(SourceTable.Rows(i).Item(0).ToString.Trim)
                 Lanlerix.Common.ADONET.ExecuteQuery(CurrentCN, Sql, False)
             End If
             If (i > 0 AndAlso (i Mod ReportProgres = 0)) Or i = Rec - 1 Then
