@@ -112,11 +112,11 @@ Partial Public Class frmImport
 
     Private ReadOnly Property PlatnikAccesCN() As String
         Get
-            Dim Serwer As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & lblPlatnikAccessFIle.Text & ";"
+            Dim Polaczenie As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & lblPlatnikAccessFIle.Text & ";"
             ' The password property is appended only when one is given. The Data Source part
             ' already ends with ";".
-            Serwer = Serwer & IIf(txtPlatnikAccessPswd.Text.Length > 0, "Jet OLEDB:Database Password=" & txtPlatnikAccessPswd.Text & "", "")
-            Return Serwer
+            Polaczenie = Polaczenie & IIf(txtPlatnikAccessPswd.Text.Length > 0, "Jet OLEDB:Database Password=" & txtPlatnikAccessPswd.Text & "", "")
+            Return Polaczenie
         End Get
     End Property
 

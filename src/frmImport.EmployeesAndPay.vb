@@ -421,14 +421,14 @@ Partial Public Class frmImport
         ImportTable(QSource, Query2, Fields)
     End Sub
 
-    Private Sub ImportDniZailkowe()
+    Private Sub ImportDniZasilkowe()
         StatusTable = "Dni zasiłkowe"
 
-        Dim Fields4, QSource, Fields5 As String
+        Dim Fields4, QSource, QInsert As String
         Dim Fields3(), Fields2(), Fields6() As String
 
         QSource = "SELECT * FROM pl_chorob"
-        Fields5 = "SELECT * FROM dnizasilkowe"
+        QInsert = "SELECT * FROM dnizasilkowe"
         Fields4 = "prac_id,rok"
 
         Fields6 = (Fields4 & ",dni").Split(","c)
@@ -436,7 +436,7 @@ Partial Public Class frmImport
 
         Fields3 = New String() {}
 
-        ImportTable(QSource, Fields5, Fields6, Fields2, Fields3, Fields3)
+        ImportTable(QSource, QInsert, Fields6, Fields2, Fields3, Fields3)
 
         ' Nulls are turned into 0 before the 33-day split below does arithmetic on chorobowew.
         QSource = "UPDATE dnizasilkowe SET chorobowew=0 WHERE chorobowew is null"

@@ -137,7 +137,7 @@ Partial Public Class frmImport
         pbAll.Value += 1
         ImportPozyczki()
         pbAll.Value += 1
-        ImportDniZailkowe()
+        ImportDniZasilkowe()
         pbAll.Value += 1
         ImportObliczonePlace()
         pbAll.Value += 1
@@ -425,8 +425,8 @@ Partial Public Class frmImport
             InsertString &= "'" & SqlText(T.Rows(i).Item("TYT_UB")) & "',"
             InsertString &= "'" & SqlText(T.Rows(i).Item("KKCH")) & "',"
             ' The comparison ignores case, and any other employment type gives Prac_typ 0.
-            Dim s1 As String = CStr(ADONET.CorrectNull(T.Rows(i).Item("TYP_ZATR"), "")).ToUpper
-            If s1 = "PRACOWNIK" Then
+            Dim TypZatrudnienia As String = CStr(ADONET.CorrectNull(T.Rows(i).Item("TYP_ZATR"), "")).ToUpper
+            If TypZatrudnienia = "PRACOWNIK" Then
                 InsertString &= ("1,")
             Else
                 InsertString &= ("0,")
