@@ -165,7 +165,7 @@ Partial Public Class frmImport
         ' 10,000,000 ticks per second. For example, 6,000,000 ticks per batch with RecordCount
         ' 1000, RecordI 99 and RecordStep 100 gives 9 batches and 5.4, shown as 5 s.
         Dim TimeLeft As Long = _RecordTime * ((RecordCount - RecordI - 1) / RecordStep) / 10000000
-        lblTime.Text = "Przewidywany pozostały czas: " & Convert.ToInt64(TimeLeft) & " s"
+        lblTime.Text = "Przewidywany pozostały czas: " & TimeLeft & " s"
         lblTime.Refresh()
 
         'Procenty
@@ -233,7 +233,7 @@ Partial Public Class frmImport
         fraStatus.Refresh()
         Dim ImportStatus As Boolean = Import()
         ' OK only when Import reports success; No otherwise, which Execute treats as failure.
-        DialogResult = CType(IIf(ImportStatus, Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.No), DialogResult)
+        DialogResult = If(ImportStatus, Windows.Forms.DialogResult.OK, Windows.Forms.DialogResult.No)
         Hide()
     End Sub
     ''' <summary>
@@ -252,7 +252,7 @@ Partial Public Class frmImport
                 Dim Wynik As BiznesmenLib.Common.TestServerResult
                 ' Index 0 means Windows authentication and anything else SQL authentication. This
                 ' is the same convention as PlatnikCN and cmbZabezpieczenia_SelectedIndexChanged.
-                Dim Zabezpieczenia As BiznesmenLib.Common.enZabezpieczenia = CType(IIf(cmbZabezpieczenia.SelectedIndex = 0, BiznesmenLib.Common.enZabezpieczenia.zNT, BiznesmenLib.Common.enZabezpieczenia.zSQL), BiznesmenLib.Common.enZabezpieczenia)
+                Dim Zabezpieczenia As BiznesmenLib.Common.enZabezpieczenia = If(cmbZabezpieczenia.SelectedIndex = 0, BiznesmenLib.Common.enZabezpieczenia.zNT, BiznesmenLib.Common.enZabezpieczenia.zSQL)
                 Me.Cursor = Cursors.WaitCursor
                 Wynik = BiznesmenLib.Common.TestServer(txtPlatnikServer.Text, txtLogin.Text, txtPasword.Text, Zabezpieczenia, txtPlatnikBaza.Text)
                 Me.Cursor = Cursors.Default
@@ -320,7 +320,7 @@ Partial Public Class frmImport
 #Region "Inne akcje"
     Private Sub cmbZabezpieczenia_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbZabezpieczenia.SelectedIndexChanged
         ' Login and password are only needed for SQL authentication, index other than 0.
-        Dim visible As Boolean = CType(IIf(cmbZabezpieczenia.SelectedIndex = 0, False, True), Boolean)
+        Dim visible As Boolean = cmbZabezpieczenia.SelectedIndex <> 0
         txtLogin.Visible = visible
         txtPasword.Visible = visible
     End Sub
@@ -507,7 +507,7 @@ Public Class Import
             frm.KadryCommonDatabaseName = DbKadryCommon
             frm.CommonDatabaseName = DbBiznesmenCommon
             frm.ShowDialog()
-            Return CBool(IIf(frm.DialogResult = DialogResult.OK, True, False))
+            Return frm.DialogResult = DialogResult.OK
         End Using
     End Function
 End Class
