@@ -115,7 +115,7 @@ Partial Public Class frmImport
             Dim Polaczenie As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & lblPlatnikAccessFIle.Text & ";"
             ' The password property is appended only when one is given. The Data Source part
             ' already ends with ";".
-            Polaczenie = Polaczenie & IIf(txtPlatnikAccessPswd.Text.Length > 0, "Jet OLEDB:Database Password=" & txtPlatnikAccessPswd.Text & "", "")
+            Polaczenie = Polaczenie & IIf(txtPlatnikAccessPswd.Text.Length > 0, "Jet OLEDB:Database Password=" & txtPlatnikAccessPswd.Text, "")
             Return Polaczenie
         End Get
     End Property
@@ -248,7 +248,6 @@ Partial Public Class frmImport
                     Return False
                 End If
             Case enImportTyp.PlatnikSQlSerwer
-                Dim Biz As New BiznesmenLib.Common
                 Dim Wynik As BiznesmenLib.Common.TestServerResult
                 ' Index 0 means Windows authentication and anything else SQL authentication. This
                 ' is the same convention as PlatnikCN and cmbZabezpieczenia_SelectedIndexChanged.
@@ -371,7 +370,6 @@ Partial Public Class frmImport
         Destination = "INSERT INTO pracownicyumowy (" & InsertFields & ",rozwiazana) "
         Destination &= "VALUES (" & InsertValues & ",0)"
 
-        Dim InsertFields2 As String = "ID,NumerKartoteki,NAZWISKO,IMIE1,PLEC,DATAURODZ,NAZWISKOPAN,IMIE2,IMIEOJCA,IMIEMATKI,NAZWPANMATKI,MIEJSCEURODZ,NARODOWOSC,OBYWATELSTWO,STANCYWILNY,DATASLUBU,DOWODWYDANY,PESEL,NIP,DOKRODZ,DokNumer,KOD,MIASTO,GMINADZIELNICA,POWIAT,ULICA,NRDOMU,NRMIESZKANIA,TELEFON1,TELEFON2,WOJEWODZTWO,POCZTA,AM_KOD,AM_MIASTO,AM_GMINADZIELNICA,AM_POWIAT,AM_ULICA,AM_NRDOMU,AM_NRMIESZKANIA,AM_TELEFON1,AM_TELEFON2,AK_KOD,AK_MIASTO,AK_GMINADZIELNICA,AK_POWIAT,AK_ULICA,AK_NRDOMU,AK_NRMIESZKANIA,AK_TELEFON1,AK_TELEFON2,DATAPRZYJECIA,DATAZWOLNIENIA,STANOWISKO,ETAT,ETAT1,CUDZ_KARTASTALA,CUDZ_KARTACZAS,AK_EMAIL,Pracodawca_typ,Pracodawca_typ_dla,WSPOLNE_GOSPOD,ZUS_IDENTYFIKATOR,ZGLOS_SPOL,ZGLOS_ZDROW,UbezpSpol_EMER,UbezpSpol_RENT,UbezpSpol_CHOR,UbezpSpol_WYPAD,UbezpSpol_EMER_F,UbezpSpol_RENT_F,UbezpSpol_CHOR_F,UbezpSpol_WYPAD_F,UbezpSpolDobr_EMER,UbezpSpolDobr_RENT,UbezpSpolDobr_CHOR,WYREJ_UBSPOL,WYREJ_UBZDROW,WYREJ_EMER,WYREJ_RENT,WYREJ_CHOR,WYREJ_WYPAD,WYREJ_ZDROW,KOD_UBEZPIECZENIA,Ochr_zrodlo_danych,Ochr_sprzeciw,Ochr_udostepniono,Ochr_Add_user,Ochr_Edit_user,Ochr_Add_date,Ochr_edit_date,kod_gminy,dzial_id"
         ' These names must match the @ parameters in InsertValues one for one.
         Dim InsertValues2() As String = InsertFields.Split(",")
         ImportTable(Source, Destination, InsertValues2, "pracownicyumowy")
@@ -409,8 +407,8 @@ Partial Public Class frmImport
         Destination = "SELECT * FROM szkolenia"
 
         Dim Fields As String = "id,nazwa,prowadzacy,okreswaznoscimies"
-        InsertFields1 = (Fields & "").Split(","c)
-        InsertFields2 = (Fields & "").Split(","c)
+        InsertFields1 = Fields.Split(","c)
+        InsertFields2 = Fields.Split(","c)
         ImportTable(Source, Destination, InsertFields1, InsertFields2, Nothing, Nothing)
     End Sub
     Private Sub ImportSzkoleniaPracownikow()
@@ -486,8 +484,8 @@ Partial Public Class frmImport
         Destination = "SELECT * FROM zus_dok"
 
         Dim Fields As String = "typ,p1,p2,p3,p4,pdata1,wystaw,bylo"
-        InsertFields1 = (Fields & "").Split(","c)
-        InsertFields2 = (Fields & "").Split(","c)
+        InsertFields1 = Fields.Split(","c)
+        InsertFields2 = Fields.Split(","c)
         ImportTable(Source, Destination, InsertFields1, InsertFields2, Nothing, Nothing)
     End Sub
 

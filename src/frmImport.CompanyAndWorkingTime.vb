@@ -101,8 +101,8 @@ Partial Public Class frmImport
         Dim AddQuery = "SELECT * FROM PracownicyWyposazenie"
 
         Kolumny = "prac_id,WYP_ID,ILOSC"
-        KolumnyZrodla = (Kolumny & "").Split(",")
-        KolumnyCelu = (Kolumny & "").Split(",")
+        KolumnyZrodla = Kolumny.Split(",")
+        KolumnyCelu = Kolumny.Split(",")
 
         ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub
@@ -289,7 +289,6 @@ Partial Public Class frmImport
         Dim Kolumny As String
         Dim KolumnyArray() As String
         Dim AddQuery As String
-        Dim AddKolumny As String
         Dim AddKolumnyArray() As String
 
         ' The 2004 columns are multiplied by normacp, so a value of 2 with normacp 8 is stored
@@ -300,11 +299,9 @@ Partial Public Class frmImport
         AddQuery = "SELECT * FROM urlopy"
 
         Kolumny = "PRZYSLUGUJEOD,DzienDlaDziecka,prac_id,Z_ZESZLEGO,RAZEM_NALEZNY,NALEZNY,WYKORZYSTANE,POZOSTALO,rok_id"
-        AddKolumny = Kolumny & ""
-        KolumnyArray = AddKolumny.Split(",")
+        KolumnyArray = Kolumny.Split(",")
 
-        AddKolumny = Kolumny & ""
-        AddKolumnyArray = AddKolumny.Split(",")
+        AddKolumnyArray = Kolumny.Split(",")
         Dim Wartosci() As String = {"4"}
         Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
@@ -333,7 +330,6 @@ Partial Public Class frmImport
         Dim Kolumny As String
         Dim KolumnyArray() As String
         Dim AddQuery As String
-        Dim AddKolumny As String
         Dim AddKolumnyArray() As String
         Query = "SELECT PRZYSLUGUJEOD,DzienDlaDziecka,prac_id,Z_ZESZLEGOh as Z_ZESZLEGO,"
         Query &= "RAZEM_NALEZNYH as RAZEM_NALEZNY,naleznygodz as NALEZNY,wykorzystaneh as WYKORZYSTANE,pozostaloh as POZOSTALO,rok as rok_id"
@@ -342,11 +338,9 @@ Partial Public Class frmImport
 
         Kolumny = "PRZYSLUGUJEOD,DzienDlaDziecka,prac_id,Z_ZESZLEGO,RAZEM_NALEZNY,NALEZNY,WYKORZYSTANE,POZOSTALO,rok_id"
 
-        AddKolumny = Kolumny & ""
-        KolumnyArray = AddKolumny.Split(",")
+        KolumnyArray = Kolumny.Split(",")
 
-        AddKolumny = Kolumny & ""
-        AddKolumnyArray = AddKolumny.Split(",")
+        AddKolumnyArray = Kolumny.Split(",")
         Dim Wartosci() As String = {"4"}
         Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
@@ -369,7 +363,6 @@ Partial Public Class frmImport
         Dim Kolumny As String
         Dim KolumnyArray() As String
         Dim AddQuery As String
-        Dim AddKolumny As String
         Dim AddKolumnyArray() As String
 
         Query = "SELECT PRZYSLUGUJEOD,DzienDlaDziecka,prac_id,Z_ZESZLEGOh as Z_ZESZLEGO,"
@@ -379,11 +372,9 @@ Partial Public Class frmImport
 
         Kolumny = "PRZYSLUGUJEOD,DzienDlaDziecka,prac_id,Z_ZESZLEGO,RAZEM_NALEZNY,NALEZNY,WYKORZYSTANE,POZOSTALO,rok_id"
 
-        AddKolumny = Kolumny & ""
-        KolumnyArray = AddKolumny.Split(",")
+        KolumnyArray = Kolumny.Split(",")
 
-        AddKolumny = Kolumny & ""
-        AddKolumnyArray = AddKolumny.Split(",")
+        AddKolumnyArray = Kolumny.Split(",")
         Dim Wartosci() As String = {"4"}
         Dim KolumnyWartosci() As String = {"UrlopNaNiedyspozcyje"}
 
@@ -446,8 +437,8 @@ Partial Public Class frmImport
 
         Kolumny = "prac_id,DATA,DATAOD,DATADO,DANE1"
 
-        KolumnyZrodla = (Kolumny & "").Split(",")
-        KolumnyCelu = (Kolumny & "").Split(",")
+        KolumnyZrodla = Kolumny.Split(",")
+        KolumnyCelu = Kolumny.Split(",")
 
         ImportTable(_Query, AddQuery, KolumnyZrodla, KolumnyCelu)
     End Sub

@@ -40,9 +40,8 @@ Partial Public Class frmImport
 
         ' Progress is reported every 1% of the rows, or after every row below 100 rows. For 2500
         ' rows iL=25, so reports come at rows 25, 50, … and at the last row.
-        Dim Z As Integer = CntTable
         ' Procenty
-        Select Case Z
+        Select Case CntTable
             Case Is < 100
                 iL = 1
             Case Else
