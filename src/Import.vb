@@ -164,7 +164,7 @@ Partial Public Class frmImport
         ' Elapsed ticks for one batch of RecordStep records, times the batches left, divided by
         ' 10,000,000 ticks per second. For example, 6,000,000 ticks per batch with RecordCount
         ' 1000, RecordI 99 and RecordStep 100 gives 9 batches and 5.4, shown as 5 s.
-        Dim TimeLeft As Long = _RecordTime * ((RecordCount - RecordI - 1) / RecordStep) / 10000000
+        Dim TimeLeft As Long = _RecordTime * ((RecordCount - RecordI - 1) / RecordStep) / TimeSpan.TicksPerSecond
         lblTime.Text = "Przewidywany pozostały czas: " & TimeLeft & " s"
         lblTime.Refresh()
 
