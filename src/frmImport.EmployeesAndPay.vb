@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports Lanlerix.Common
-Imports System.io
+Imports System.IO
 
 Imports BiznesmenLib.Spolki
 Imports KadryLogic

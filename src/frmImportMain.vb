@@ -38,7 +38,7 @@ Partial Public Class frmImport
         _ImportError = False
         ' False means the log file is overwritten on every run. The relative path puts it in the
         ' current working directory.
-        _ErrorFile = New streamwriter("ImportError.txt", False)
+        _ErrorFile = New StreamWriter("ImportError.txt", False)
 
         Me.Cursor = Cursors.WaitCursor
         lblTablica.Text = "Inicjalizacja danych"
