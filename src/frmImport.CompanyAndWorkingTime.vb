@@ -213,22 +213,22 @@ Partial Public Class frmImport
         StatusTable = "Nieobecnosci - korekta"
         Dim cp As New CzasPracy(CurrentCN)
         Dim AddQuery = "SELECT * FROM nieobecnosci"
-        Dim TabelaObecnosci As DataTable
+        Dim TabelaNieobecnosci As DataTable
         ' This reads absences from the new database, not the Access file, so it only has rows
         ' to correct after ImportNieobecnosci has run.
-        TabelaObecnosci = Lanlerix.Common.ADONET.GetQuery(CurrentCN, AddQuery)
+        TabelaNieobecnosci = Lanlerix.Common.ADONET.GetQuery(CurrentCN, AddQuery)
         RecordTimeStart()
-        Dim LicznikMAX As Integer = TabelaObecnosci.Rows.Count
+        Dim LicznikMAX As Integer = TabelaNieobecnosci.Rows.Count
         Dim LicznikAKT As Integer = 1
         ' The progress step is a hundredth of the row count. For 250 rows, CInt(2.5) rounds to
         ' even and gives 2. For 50 rows or fewer it rounds to 0, hence the floor of 1.
         Dim Skok As Integer = CInt(LicznikMAX / 100)
         If Skok = 0 Then Skok = 1
-        For Each RowObecnosci As DataRow In TabelaObecnosci.Rows
-            Dim id As Long = RowObecnosci.Item("id")
-            Dim prac_id As Long = RowObecnosci.Item("prac_id")
-            Dim data_od As Date = RowObecnosci.Item("data_od")
-            Dim data_do As Date = RowObecnosci.Item("data_do")
+        For Each RowNieobecnosci As DataRow In TabelaNieobecnosci.Rows
+            Dim id As Long = RowNieobecnosci.Item("id")
+            Dim prac_id As Long = RowNieobecnosci.Item("prac_id")
+            Dim data_od As Date = RowNieobecnosci.Item("data_od")
+            Dim data_do As Date = RowNieobecnosci.Item("data_do")
             ' This is an inclusive calendar-day count, so 1 to 5 March gives DateDiff 4 + 1 =
             ' 5.
             Dim dninb As Integer = DateDiff(DateInterval.Day, data_od, data_do) + 1
@@ -241,7 +241,7 @@ Partial Public Class frmImport
             ' Only these absence types have DEC_TYP forced to 3. Every other type keeps its
             ' imported value. TYP, id, prac_id and both dates must not be null, or the
             ' conversions in this loop throw.
-            Select Case CInt(RowObecnosci.Item("TYP"))
+            Select Case CInt(RowNieobecnosci.Item("TYP"))
                 Case 10, 11, 15, 28, 32
                     Query &= ",DEC_TYP=3"
             End Select
